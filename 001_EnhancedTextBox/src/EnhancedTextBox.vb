@@ -327,11 +327,11 @@ Public Property RegularExpressionErrorMessage() As String
             End If
         ElseIf _filterType = FilterTypes.Hexadecimal Then
             ' Like tests the one character against the bracket list.
-            RestrictCharacters(e, "[0-9,A-F,a-f]")
+            RestrictCharacters(e, "[0-9A-Fa-f]")
 
         ElseIf _filterType = FilterTypes.HexadecimalWithSpaces Then
 
-            RestrictCharacters(e, "[0-9,A-F,a-f, ]")
+            RestrictCharacters(e, "[0-9A-Fa-f ]")
 
         End If
     End Sub

@@ -718,10 +718,9 @@ namespace ImageListControl
                             break;
 
                         case Keys.Down:
-                            // Down moves only from indices below Count - Count % mColumns - 1.
-                            // With 10 items in 4 columns that is below 7, and index 6 moves to
-                            // min(10, 9) = 9.
-                            if (mSelectionStartIndex < Items.Count - Items.Count % mColumns - 1)
+                            // Down moves only while a later row holds a tile. With 10 items in
+                            // 4 columns, index 6 moves to min(10, 9) = 9; the last row stays.
+                            if (mSelectionStartIndex / mColumns < (Items.Count - 1) / mColumns)
                             {
                                 Items[mSelectionStartIndex].Selected = false;
                                 mSelectionEndIndex = Math.Min(mSelectionStartIndex + mColumns, Items.Count - 1);
