@@ -28,7 +28,7 @@ Partial Class frmAbout
         Me.lblCopyright = New System.Windows.Forms.Label()
         Me.OKButton = New System.Windows.Forms.Button()
         Me.lblCompanyName = New System.Windows.Forms.LinkLabel()
-        Me.cpnlInput = New Telaeris.Controls.CustomPanel()
+        Me.cpnlInput = New Ralvaria.Controls.CustomPanel()
         Me.lblDatabase = New System.Windows.Forms.Label()
         Me.PictureBox2 = New System.Windows.Forms.PictureBox()
         Me.cpnlInput.SuspendLayout()
@@ -159,6 +159,6 @@ Partial Class frmAbout
     Friend WithEvents lblCopyright As Label
     Friend WithEvents OKButton As Button
     Friend WithEvents lblCompanyName As LinkLabel
-    Friend WithEvents cpnlInput As Telaeris.Controls.CustomPanel
+    Friend WithEvents cpnlInput As Ralvaria.Controls.CustomPanel
     Friend WithEvents lblDatabase As Label
 End Class

@@ -67,8 +67,8 @@ Partial Public Class frmCheckout
             ' Grid columns read here: 0 quantity, 1 stock number, 2 serial number, 5 item type
             ' name, 9 item id.
             For Each row As DataGridViewRow In dgvItems.Rows
-                info.Quantity = modGeneral.NullToInt(row.Cells(0).Value, 0)
-                info.ItemId = modGeneral.NullToInt(row.Cells(9).Value, -1)
+                info.Quantity = modGeneral.NullToInteger(row.Cells(0).Value, 0)
+                info.ItemId = modGeneral.NullToInteger(row.Cells(9).Value, -1)
                 info.ItemType = SetItemTypeName(CStr(row.Cells(5).Value))
                 info.StockNo = modGeneral.NullToString(row.Cells(1).Value, "")
                 info.SerialNo = modGeneral.NullToString(row.Cells(2).Value, "")
@@ -175,7 +175,7 @@ Partial Public Class frmCheckout
                     ' When bonlySelected is set, only selected rows are checked, matching the rows
                     ' ProcessTransaction keeps.
                     If Not bonlySelected OrElse dgvItems.Rows(iRow).Selected Then
-                        Dim iItemId As Integer = modGeneral.NullToInt(dgvItems.Rows(iRow).Cells(9).Value, -1)
+                        Dim iItemId As Integer = modGeneral.NullToInteger(dgvItems.Rows(iRow).Cells(9).Value, -1)
                         Dim sStockNo As String = modGeneral.NullToString(dgvItems.Rows(iRow).Cells(1).Value, "")
                         ' An item belongs to the zone when it has a non-deleted items_zones row
                         ' for the current zone with a positive total_count.

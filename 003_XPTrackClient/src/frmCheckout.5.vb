@@ -266,7 +266,7 @@ Partial Public Class frmCheckout
             dgvItems.Columns("StatusName").Visible = False
             dgvItems.Columns("CatalogItemID").Visible = False
             dgvItems.Columns("StatusID").Visible = False
-            dgvItems.Columns("colItemID").Visible = False
+            dgvItems.Columns("colItemId").Visible = False
 
             ' An error is shown in a message box, and sizing still runs afterwards.
             SelectItemRow(i)
@@ -302,14 +302,14 @@ Partial Public Class frmCheckout
         ' Loop through each column in the DataGridView
         For Each col As DataGridViewColumn In dgvItems.Columns
             ' Get the header size
-            Dim headerWidth As Integer = TextRenderer.MeasureText(col.HeaderText, col.InheritedStyle.Font).Width
+            Dim headerWidth As Integer = TextRenderer.MeasureText(col.HeaderText, dgvItems.DefaultCellStyle.Font).Width
             col.Width = headerWidth + 10 ' Add some padding
             ' Loop through each row in the DataGridView
             For Each row As DataGridViewRow In dgvItems.Rows
                 ' Get the value size
                 If row.Cells(col.Index).Value IsNot Nothing Then
                     Dim currentWidth As Integer
-                    currentWidth = TextRenderer.MeasureText(row.Cells(col.Index).Value.ToString(), col.InheritedStyle.Font).Width + 10 ' Add some padding
+                    currentWidth = TextRenderer.MeasureText(row.Cells(col.Index).Value.ToString(), dgvItems.DefaultCellStyle.Font).Width + 10 ' Add some padding
                     col.Width = Math.Max(col.Width, currentWidth)
                 Else
                     ' An empty cell keeps the column at least 35px wide.

@@ -140,7 +140,7 @@ Partial Public Class frmCheckout
                 bFilterTurn = False
                 If m_processStep = PROCESS_STEP.GETTING_USER Then
                     filterUsers(sFilter)
-                ElseIf m_processStep = PROCESS_STEP.GETTING_ZONE Then
+                ElseIf m_processStep = PROCESS_STEP.SETTING_ZONE Then
                     filterZones(sFilter)
                 Else
                     filterItems(sFilter)

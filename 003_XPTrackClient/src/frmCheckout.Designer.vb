@@ -790,7 +790,7 @@ Partial Class frmCheckout
         Me.txtInput.BackColor = System.Drawing.Color.White
         Me.txtInput.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.txtInput.DisablePaste = False
-        Me.txtInput.EnforceCasing = EnhancedTextBox.Cases.None
+        Me.txtInput.EnforceCasing = EnhancedTextBox.Cases.Mixed
         Me.txtInput.FilterType = EnhancedTextBox.FilterTypes.None
         Me.txtInput.Font = New System.Drawing.Font("Verdana", 16.0!)
         Me.txtInput.ForeColor = System.Drawing.SystemColors.WindowText
@@ -871,8 +871,8 @@ Partial Class frmCheckout
         Me.txtQuantity.BackColor = System.Drawing.Color.White
         Me.txtQuantity.Cursor = System.Windows.Forms.Cursors.IBeam
         Me.txtQuantity.DisablePaste = True
-        Me.txtQuantity.EnforceCasing = EnhancedTextBox.Cases.None
-        Me.txtQuantity.FilterType = EnhancedTextBox.FilterTypes.OnlyNumbers
+        Me.txtQuantity.EnforceCasing = EnhancedTextBox.Cases.Mixed
+        Me.txtQuantity.FilterType = EnhancedTextBox.FilterTypes.IntegerNumeric
         Me.txtQuantity.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Bold)
         Me.txtQuantity.ForeColor = System.Drawing.SystemColors.WindowText
         Me.txtQuantity.HighlightColor = System.Drawing.Color.FromArgb(CType(CType(111, Byte), Integer), CType(CType(161, Byte), Integer), CType(CType(217, Byte), Integer))

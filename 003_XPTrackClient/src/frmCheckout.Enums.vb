@@ -15,8 +15,6 @@ Partial Public Class frmCheckout
         CatalogItemID
     End Enum
 
-    Private Delegate Sub HandleQueueThreadUpdatedDelegate(iSize As Integer)
-
     Public Enum ITEM_TYPE
         UNKNOWN = -1
         UNIQUE = 0
