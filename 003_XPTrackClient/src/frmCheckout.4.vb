@@ -75,10 +75,6 @@ Partial Public Class frmCheckout
                 info.EntityType = "user"
                 info.ActivityType = m_modeCurrent
 
-                ' One entry per row in both lists, so index i of each list refers to the same row.
-                lstItemIds.Add(info.ItemId)
-                lstQuantities.Add(info.Quantity)
-
                 ' For a check-in of item type 1, the scanned quantity is compared with what the
                 ' employee has issued. The operator can confirm a larger or unissued quantity or
                 ' skip the row.
@@ -99,6 +95,11 @@ Partial Public Class frmCheckout
                         End If
                     End If
                 End If
+
+                ' One entry per row checked in, in both lists, so index i of each list refers to the
+                ' same row.
+                lstItemIds.Add(info.ItemId)
+                lstQuantities.Add(info.Quantity)
 
                 ' The first failed update stops the loop. The exception below then rolls back
                 ' every row already written.
