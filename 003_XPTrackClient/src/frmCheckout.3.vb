@@ -117,10 +117,11 @@ Partial Public Class frmCheckout
                 String.IsNullOrEmpty(m_settings.ReaderID)) Then
             MsgBox("Checkout Client is not connected to a server.  Exiting Application")
             Me.Close()
+            Return
         End If
 
         If bChanged Then
-            m_settings.Zone = -1 'force the program to ask for a zone
+            lblCurrentZone_LinkClicked(Nothing, Nothing) 'force the program to ask for a zone
             InitializeForm()
         End If
 
@@ -240,6 +241,9 @@ Partial Public Class frmCheckout
             My.Settings.Save()
         End If
 
+        ' Mono moves only visible anchored controls: the queue badge takes part while the form takes
+        ' its size, so that it stays on the connection icon.
+        Dim bBadgeVisible As Boolean = numOval.Visible : numOval.Visible = True
         Me.Location = My.Settings.FormLocation
         Me.Size = My.Settings.FormSize
 
@@ -250,6 +254,7 @@ Partial Public Class frmCheckout
         ElseIf My.Settings.FormState = FormWindowState.Normal Then
             Me.WindowState = FormWindowState.Normal
         End If
+        numOval.Visible = bBadgeVisible
 
 
         mnuUseImages.Checked = My.Settings.UseImages
@@ -360,6 +365,8 @@ Partial Public Class frmCheckout
 
         Select Case m_modeCurrent
             Case frmCheckout.ACTIVITY_TYPES.CHECK_IN, frmCheckout.ACTIVITY_TYPES.CHECK_OUT
+                ' Leaving unique check-in by a typed command or code starts again at the employee.
+                If m_processStep = PROCESS_STEP.GETTING_UNIQUE_ITEM_FOR_CHECKIN Then m_processStep = PROCESS_STEP.RESET_TO_START
                 btnFinish.Visible = True
                 pnlCheckInOut.Visible = True
                 btnRemoveItem.Visible = True
@@ -379,6 +386,8 @@ Partial Public Class frmCheckout
                 btnFinish.Visible = True
 
             Case frmCheckout.ACTIVITY_TYPES.CHECK_IN_UNIQUE_ITEMS
+                ' Unique check-in scans items with no employee, however the mode was chosen.
+                If m_processStep <> PROCESS_STEP.SETTING_ZONE Then m_processStep = PROCESS_STEP.GETTING_UNIQUE_ITEM_FOR_CHECKIN
                 pnlCheckInOut.Visible = True
                 lblMode.Text = "Unique Check In"
                 btnCheckInSelectedItems.Visible = False

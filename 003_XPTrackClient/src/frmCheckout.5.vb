@@ -303,7 +303,7 @@ Partial Public Class frmCheckout
         For Each col As DataGridViewColumn In dgvItems.Columns
             ' Get the header size
             Dim headerWidth As Integer = TextRenderer.MeasureText(col.HeaderText, dgvItems.DefaultCellStyle.Font).Width
-            col.Width = headerWidth + 10 ' Add some padding
+            col.Width = Math.Max(headerWidth + 10, col.MinimumWidth) ' Add some padding, no less than the column's minimum
             ' Loop through each row in the DataGridView
             For Each row As DataGridViewRow In dgvItems.Rows
                 ' Get the value size

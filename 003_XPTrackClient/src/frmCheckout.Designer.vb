@@ -493,6 +493,7 @@ Partial Class frmCheckout
         Me.dgvItems.AllowUserToResizeRows = False
         Me.dgvItems.AutoSizeColumnsMode = System.Windows.Forms.DataGridViewAutoSizeColumnsMode.Fill
         Me.dgvItems.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.dgvItems.ContextMenuStrip = Me.cmsDatagrid
         DataGridViewCellStyle11.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
         DataGridViewCellStyle11.BackColor = System.Drawing.SystemColors.Control
         DataGridViewCellStyle11.Font = New System.Drawing.Font("Microsoft Sans Serif", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
