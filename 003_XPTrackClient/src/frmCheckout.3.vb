@@ -413,6 +413,7 @@ Partial Public Class frmCheckout
         txtStatus.Visible = False
         txtStatusWithPic.Visible = False
         picEmpOrItemImage.Visible = False
+        picReadyToSetZone.Visible = False
         picReadyToScanUsers.Visible = False
         pnlReadyToScanItems.Visible = False
         dgvItems.Visible = False

@@ -59,6 +59,7 @@ Public Class CheckoutFlowTests
         Dim f = StartForm()
         Scan(f, "Annex")
         Assert.Equal("Annex", f.lblCurrentZone.Text)
+        Assert.False(f.picReadyToSetZone.Visible)
         Assert.Equal(PStep.GETTING_USER, GetPrivate(f, "m_processStep"))
 
         CallPrivate(f, "lblCurrentZone_LinkClicked", f.lblCurrentZone, Nothing)
