@@ -49,41 +49,29 @@ Namespace Ralvaria.DatabaseSyncClient
             End Set
         End Property
 
-        Public Property Credential As String
+        Public ReadOnly Property Credential As String
             Get
                 Return GetValue("Credential")
             End Get
-            Set(value As String)
-                SetValue("Credential", value)
-            End Set
         End Property
 
-        Public Property ReaderID As String
+        Public ReadOnly Property ReaderID As String
             Get
                 Return GetValue("ReaderID")
             End Get
-            Set(value As String)
-                SetValue("ReaderID", value)
-            End Set
         End Property
 
-        Public Property ReaderName As String
+        Public ReadOnly Property ReaderName As String
             Get
                 Return GetValue("ReaderName")
             End Get
-            Set(value As String)
-                SetValue("ReaderName", value)
-            End Set
         End Property
 
         ''' <summary>The folder that stands in for the sync server (relative to the program's folder).</summary>
-        Public Property ServerFolder As String
+        Public ReadOnly Property ServerFolder As String
             Get
                 Return GetValue("ServerFolder")
             End Get
-            Set(value As String)
-                SetValue("ServerFolder", value)
-            End Set
         End Property
 
         Friend ReadOnly Property ServerPath As String
