@@ -8,16 +8,6 @@ Imports PStep = XPTrackClient.frmCheckout.PROCESS_STEP
 ''' <summary>Jobs X1-X8 through frmCheckout as the program joins it: text typed into txtInput with Enter, the grid, labels and database read back.</summary>
 Public Class CheckoutFlowTests
 
-    ''' <summary>Pumps the message loop until the condition holds (the live search runs on a timer).</summary>
-    Friend Shared Sub WaitFor(cond As Func(Of Boolean))
-        Dim dtEnd As Date = Date.Now.AddSeconds(5)
-        Do Until cond() OrElse Date.Now > dtEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.True(cond(), "timed out")
-    End Sub
-
     Friend Shared Function ZoneCounts() As String
         Return CStr(QueryValue("SELECT group_concat(item_id || ':' || zone_id || ':' || on_hand || '/' || total_count) FROM (SELECT * FROM items_zones ORDER BY id)"))
     End Function

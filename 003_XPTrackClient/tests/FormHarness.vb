@@ -64,6 +64,16 @@ Public Module FormHarness
         End Using
     End Function
 
+    ''' <summary>Pumps the message loop until the condition holds (the live search runs on a timer).</summary>
+    Public Sub WaitFor(cond As Func(Of Boolean))
+        Dim dtEnd As Date = Date.Now.AddSeconds(5)
+        Do Until cond() OrElse Date.Now > dtEnd
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(cond(), "timed out")
+    End Sub
+
     ''' <summary>Types the text into txtInput and presses Enter, as a scanner does.</summary>
     Public Sub Scan(f As frmCheckout, sText As String)
         f.txtInput.Text = sText

@@ -8,15 +8,6 @@ Imports PStep = XPTrackClient.frmCheckout.PROCESS_STEP
 ''' <summary>Jobs X9-X12 (modes, removing rows, grid font size, Use Images) through frmCheckout, then the rules they rest on.</summary>
 Public Class ModesAndSettingsTests
 
-    Friend Shared Sub WaitUntil(cond As Func(Of Boolean))
-        Dim dtEnd As Date = Date.Now.AddSeconds(5)
-        Do Until cond() OrElse Date.Now > dtEnd
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Assert.True(cond(), "timed out")
-    End Sub
-
     ''' <summary>Zone Main Room and John Smith set; the texts are then scanned one by one.</summary>
     Private Shared Function StartWithJohn(ParamArray aScans() As String) As frmCheckout
         Dim f = StartForm()
@@ -219,7 +210,7 @@ Public Class ModesAndSettingsTests
         Scan(f, "Main Room")
         Assert.True(f.mnuUseImages.Checked)
         f.txtInput.Text = "Smith"
-        WaitUntil(Function() f.imgSearch.Visible)
+        WaitFor(Function() f.imgSearch.Visible)
         Assert.Equal(2, f.imgSearch.Count)
         Assert.False(f.dgvList.Visible)
 
@@ -229,7 +220,7 @@ Public Class ModesAndSettingsTests
         f = RestartForm(f)
         Assert.False(f.mnuUseImages.Checked)
         f.txtInput.Text = "Smith"
-        WaitUntil(Function() f.dgvList.Visible AndAlso f.dgvList.Rows.Count >= 2)
+        WaitFor(Function() f.dgvList.Visible AndAlso f.dgvList.Rows.Count >= 2)
         Assert.False(f.imgSearch.Visible)
         Assert.Contains("Smithers", f.dgvList.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("last_name").Value)))
         CloseForm(f)
