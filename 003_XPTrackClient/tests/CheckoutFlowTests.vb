@@ -116,10 +116,7 @@ Public Class CheckoutFlowTests
     End Sub
 
     <Fact> Public Sub X5_Quantity_ButtonsTypedValueAndCodesOnTheSelectedRowsThatAreNotUnique()
-        Dim f = StartForm()
-        For Each s In {"Main Room", "1001", "D-100", "G-200", "T-300"}
-            Scan(f, s)
-        Next
+        Dim f = StartWith("Main Room", "1001", "D-100", "G-200", "T-300")
         CallPrivate(f, "btnQtyAdd_Click", Nothing, EventArgs.Empty)
         CallPrivate(f, "btnQtyAdd_Click", Nothing, EventArgs.Empty)
         Assert.Equal("3 T-300 Consumable", GridRows(f)(2))
@@ -144,10 +141,7 @@ Public Class CheckoutFlowTests
     <InlineData("XPTPROC")>
     <InlineData("btnFinish")>
     Public Sub X6_CheckOut_WritesTheCountsQueuesOneRequestAndResets(sFinish As String)
-        Dim f = StartForm()
-        For Each s In {"Main Room", "1001", "D-100", "G-200", "G-200", "T-300"}
-            Scan(f, s)
-        Next
+        Dim f = StartWith("Main Room", "1001", "D-100", "G-200", "G-200", "T-300")
         If sFinish = "btnFinish" Then CallPrivate(f, "btnFinish_Click", f.btnFinish, EventArgs.Empty) Else Scan(f, sFinish)
 
         Assert.Equal("1:1:0/1,2:1:8/8,3:1:9/10,4:2:1/1", ZoneCounts())

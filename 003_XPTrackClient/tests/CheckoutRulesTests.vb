@@ -9,14 +9,6 @@ Imports ItemType = XPTrackClient.frmCheckout.ITEM_TYPE
 ''' <summary>The rules that jobs X2-X8 rest on, through frmCheckout's own members.</summary>
 Public Class CheckoutRulesTests
 
-    Private Shared Function StartWith(ParamArray aScans() As String) As frmCheckout
-        Dim f = StartForm()
-        For Each s In aScans
-            Scan(f, s)
-        Next
-        Return f
-    End Function
-
     ''' <summary>A zone, an employee or an item that doesn't match once is refused with its reason, and the step and grid stay.</summary>
     <Theory>
     <InlineData("", "Main", "Too Many Zones Match")>

@@ -74,6 +74,15 @@ Public Module FormHarness
         Assert.True(cond(), "timed out")
     End Sub
 
+    ''' <summary>StartForm, then the texts scanned one by one.</summary>
+    Public Function StartWith(ParamArray aScans() As String) As frmCheckout
+        Dim f = StartForm()
+        For Each s In aScans
+            Scan(f, s)
+        Next
+        Return f
+    End Function
+
     ''' <summary>Types the text into txtInput and presses Enter, as a scanner does.</summary>
     Public Sub Scan(f As frmCheckout, sText As String)
         f.txtInput.Text = sText

@@ -8,17 +8,6 @@ Imports PStep = XPTrackClient.frmCheckout.PROCESS_STEP
 ''' <summary>Jobs X9-X12 (modes, removing rows, grid font size, Use Images) through frmCheckout, then the rules they rest on.</summary>
 Public Class ModesAndSettingsTests
 
-    ''' <summary>Zone Main Room and John Smith set; the texts are then scanned one by one.</summary>
-    Private Shared Function StartWithJohn(ParamArray aScans() As String) As frmCheckout
-        Dim f = StartForm()
-        Scan(f, "Main Room")
-        Scan(f, "1001")
-        For Each s In aScans
-            Scan(f, s)
-        Next
-        Return f
-    End Function
-
     Private Shared Sub AssertMode(f As frmCheckout, mode As Mode, iStep As PStep)
         Assert.Equal(mode, GetPrivate(f, "m_modeCurrent"))
         Assert.Equal(iStep, GetPrivate(f, "m_processStep"))
@@ -106,7 +95,7 @@ Public Class ModesAndSettingsTests
     <InlineData("XPTCQUE")>
     <InlineData("Escape")>
     Public Sub Clear_EmptiesTheTransactionAndAsksForTheEmployee(sEntry As String)
-        Dim f = StartWithJohn("G-200")
+        Dim f = StartWith("Main Room", "1001", "G-200")
         If sEntry = "Escape" Then PressKey(f, Keys.Escape) Else Scan(f, sEntry)
         Assert.Empty(GridRows(f))
         Assert.Equal("", f.lblNameTitle.Text)
@@ -163,7 +152,7 @@ Public Class ModesAndSettingsTests
     End Sub
 
     <Fact> Public Sub X10_RemoveRows_ByTheButtonAndByTheGridsContextMenu()
-        Dim f = StartWithJohn("D-100", "G-200", "T-300")
+        Dim f = StartWith("Main Room", "1001", "D-100", "G-200", "T-300")
         f.dgvItems.CurrentCell = f.dgvItems.Rows(1).Cells(1)
         f.btnRemoveItem.PerformClick()
         Assert.Equal({"1 D-100 Unique", "1 T-300 Consumable"}, GridRows(f))
@@ -179,7 +168,7 @@ Public Class ModesAndSettingsTests
     End Sub
 
     <Fact> Public Sub X11_GridFontSize_UpAndDown_KeptAcrossARestart()
-        Dim f = StartWithJohn("G-200")
+        Dim f = StartWith("Main Room", "1001", "G-200")
         f.btnIncreaseFontSize.PerformClick()
         f.btnIncreaseFontSize.PerformClick()
         Assert.Equal(12.0F, f.dgvItems.DefaultCellStyle.Font.Size)
@@ -196,7 +185,7 @@ Public Class ModesAndSettingsTests
     End Sub
 
     <Fact> Public Sub GridFontSize_DoesNotGoBelowSix()
-        Dim f = StartWithJohn("G-200")
+        Dim f = StartWith("Main Room", "1001", "G-200")
         XPTrackClient.My.MySettings.Default.GridFontSize = 6
         f.btnDecreaseFontSize.PerformClick()
         Assert.Equal(6, XPTrackClient.My.MySettings.Default.GridFontSize)
@@ -233,7 +222,7 @@ Public Class ModesAndSettingsTests
     <InlineData("0", "1")>
     <InlineData("abc", "3")>
     Public Sub TxtQuantity_FallsBackToOneOrToTheLastGoodValue(sTyped As String, sQuantity As String)
-        Dim f = StartWithJohn("G-200")
+        Dim f = StartWith("Main Room", "1001", "G-200")
         f.txtQuantity.Text = "3"
         f.txtQuantity.Text = sTyped
         Assert.Equal(sQuantity, f.txtQuantity.Text)

@@ -59,10 +59,7 @@ Public Class SyncAndScreensTests
 
     ''' <summary>A pass of the queue thread runs on a worker thread as the sync client's does; Sync Now runs one at once.</summary>
     <Fact> Public Sub X14_Sync_TheBadgeCountsWhatWaitsSyncNowDeliversAndTheIconTogglesTheLog()
-        Dim f = StartForm()
-        For Each s In {"Main Room", "1001", "G-200", "go"}
-            Scan(f, s)
-        Next
+        Dim f = StartWith("Main Room", "1001", "G-200", "go")
         Directory.Delete(ServerFolder, True)
         f.pbConnected.Image = Nothing
         Dim thread As New Thread(Sub() CallByName(GetPrivate(f, "m_RalvariaSync"), "SyncNow", CallType.Method))
