@@ -253,9 +253,9 @@ Public Property RegularExpressionErrorMessage() As String
                 updateSearchLabel()
             Else
                 ' The hint and the rings are siblings on the parent, so they must be hidden with
-                ' the box.
+                ' the box. A box with no parent yet has no rings to hide.
                 _lblSearch.Visible = False
-                updateHighlightGradient(False)
+                If Me.Parent IsNot Nothing Then updateHighlightGradient(False)
             End If
             MyBase.Visible = Value
         End Set
@@ -263,9 +263,9 @@ Public Property RegularExpressionErrorMessage() As String
     Protected Overrides Function ProcessCmdKey(ByRef msg As Message, ByVal keyData As Keys) As Boolean
 
         If _DisablePaste = True Then
-            If keyData = (Keys.Control Or Keys.V) Then
+            If keyData = (Keys.Control Or Keys.V) Or keyData = (Keys.Shift Or Keys.Insert) Then
                 ' Returning True marks the key as handled, so the base never pastes. Only the
-                ' exact Ctrl+V chord is caught.
+                ' exact Ctrl+V and Shift+Insert chords are caught.
                 Return True
             Else
                 Return MyBase.ProcessCmdKey(msg, keyData)
@@ -441,11 +441,9 @@ Public Property RegularExpressionErrorMessage() As String
     End Sub
 
     Public Sub ShowErrorBalloon(ByVal str As String)
-        ' A new tooltip is made on every call. It shows 10 px right of and 40 px above the box for
+        ' One tooltip serves every call. It shows 10 px right of and 40 px above the box for
         ' 2000 ms.
-        Dim tip As New ToolTip()
-
-        With tip
+        With _tipError
             .IsBalloon = True
             .Show(str, Me, 10, -40, 2000)
         End With
@@ -492,9 +490,12 @@ Public Property RegularExpressionErrorMessage() As String
     Public m_lblHighLight3 As New Label
     Public m_lblHighLight2 As New Label
     Public m_lblHighLight1 As New Label
+    Private _tipError As New ToolTip()
 
     Private Sub EnhancedTextBox_Move(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Move
         updateSearchLabel()
+        ' Rings that are showing move with the box.
+        If _highlightOnFocus AndAlso Me.Focused Then updateHighlightGradient(True)
     End Sub
 
     Private Sub EnhancedTextBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.TextChanged
@@ -508,8 +509,8 @@ Public Property RegularExpressionErrorMessage() As String
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
         Try
             ' Resize can happen before the box has a parent, which updateHighlight needs, so
-            ' errors are ignored.
-            updateHighlightGradient(_highlightOnFocus)
+            ' errors are ignored. The rings show only while the box has the focus.
+            updateHighlightGradient(_highlightOnFocus AndAlso Me.Focused)
         Catch ex As Exception
             ' Do Nothing
         End Try

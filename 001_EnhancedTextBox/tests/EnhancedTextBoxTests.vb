@@ -185,10 +185,15 @@ Public Class EnhancedTextBoxTests
         Assert.Equal(0, m_frm.Controls.GetChildIndex(m_box))
         m_other.Focus()
         Assert.All(rings, Sub(r) Assert.False(r.Visible))
+        m_box.Width = 120
+        Assert.All(rings, Sub(r) Assert.False(r.Visible))
     End Sub
 
     <Fact>
     Public Sub VisibleFalse_HidesTheBoxItsHintAndItsRings()
+        Dim boxWithoutParent As New ETB.EnhancedTextBox With {.Visible = False}
+        m_frm.Controls.Add(boxWithoutParent)
+        Assert.False(boxWithoutParent.Visible)
         m_box.SearchText = "Find item"
         m_box.HighlightOnFocus = True
         m_box.Focus()
