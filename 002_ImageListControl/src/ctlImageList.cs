@@ -206,6 +206,7 @@ namespace ImageListControl
                 Items.Clear();
                 mCanvas.Height = 0;
                 mImageData = new List<ImageEntry>();
+                mFilteredImages.ForEach(img => img.Dispose());
                 mFilteredImages = new List<Image>();
                 mFilter = "";
                 mUpdatingFilteredImages = false;
@@ -430,6 +431,13 @@ namespace ImageListControl
             // Resize handler, which would call this method again.
             if (mUpdatingFilteredImages || mImageData == null || mImageData.Count == 0)
             {
+                // Outside a rebuild, the tiles of the last entries go with them.
+                if (!mUpdatingFilteredImages)
+                {
+                    mFilteredImages.ForEach(img => img.Dispose());
+                    mFilteredImages.Clear();
+                    Items.Clear();
+                }
                 mCanvas.Height = 0;
                 return;
             }
@@ -471,7 +479,12 @@ namespace ImageListControl
                                         mFilteredImages.Add(imgThumb);
                                     }
                                     else
-                                        mFilteredImages.Add(img);
+                                    {
+                                        // A copy, since the image would need the stream, which
+                                        // closes below.
+                                        mFilteredImages.Add(new Bitmap(img));
+                                        img.Dispose();
+                                    }
                                     // ImageIndex holds the tile's position in the filtered grid,
                                     // and Name holds the entry ID as text. SelectedIndices and
                                     // SelectedIDs read these back.
@@ -540,11 +553,11 @@ namespace ImageListControl
         private void mCanvas_MouseDown(object sender, MouseEventArgs e)
         {
             this.Focus();
-            // Row and column come from the visible grid size, e.g. height 400 with 5 rows and
-            // width 600 with 4 columns: a click at (320, 170) gives row 2, column 2, index 10. e.Y
-            // is in canvas coordinates, so scrolled rows count.
+            // Row and column come from the visible grid size, as painted, e.g. height 400 with 5
+            // rows and canvas width 600 with 4 columns: a click at (320, 170) gives row 2, column
+            // 2, index 10. e.Y is in canvas coordinates, so scrolled rows count.
             int i = (int)Math.Floor(e.Y / (this.Height / (double)mRows));
-            int j = (int)Math.Floor(e.X / (this.Width / (double)mColumns));
+            int j = (int)Math.Floor(e.X / (mCanvas.Width / (double)mColumns));
 
             int itemIndex = (i * mColumns) + j;
             if (itemIndex < Items.Count)
@@ -600,7 +613,6 @@ namespace ImageListControl
         protected override bool IsInputKey(Keys keyData)
         {
             {
-                Parent.Text = keyData.ToString();
                 switch (keyData)
                 {
                     case Keys.Up:
@@ -676,7 +688,7 @@ namespace ImageListControl
                         // Left and Right step one tile in flat order, wrapping across rows, and
                         // leave a single tile selected.
                         case Keys.Left:
-                            if (mSelectionStartIndex > 0)
+                            if (mSelectionEndIndex > 0)
                             {
                                 Items.ForEach(delegate(ListViewItem i)
                                 {
@@ -691,7 +703,7 @@ namespace ImageListControl
                             break;
 
                         case Keys.Right:
-                            if (mSelectionStartIndex < Items.Count - 1)
+                            if (mSelectionEndIndex < Items.Count - 1)
                             {
                                 Items.ForEach(delegate(ListViewItem i)
                                 {
@@ -707,7 +719,7 @@ namespace ImageListControl
 
                         // Up and Down move one row, and deselect only the tile at the start index.
                         case Keys.Up:
-                            if (mSelectionStartIndex >= mColumns)
+                            if (mSelectionEndIndex >= mColumns)
                             {
                                 Items[mSelectionStartIndex].Selected = false;
                                 mSelectionEndIndex = mSelectionEndIndex - mColumns;
@@ -791,12 +803,12 @@ namespace ImageListControl
         }
 
         /// <summary>
-        /// Focus lives on the canvas, so OnPaint's focus rectangle and keyboard handling follow the
-        /// canvas.
+        /// A click focuses the control itself, as the canvas takes no focus; either counts, so
+        /// OnPaint's focus rectangle follows the focus.
         /// </summary>
         public override bool Focused
         {
-            get { return mCanvas.Focused; }
+            get { return base.Focused || mCanvas.Focused; }
         }
     }
 

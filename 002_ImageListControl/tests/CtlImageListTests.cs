@@ -115,6 +115,11 @@ namespace ImageListControl.Tests
             Assert.Equal(2, mCtl.Count());
             Assert.False(mCtl.ContainsEntry("apple"));
             Assert.Equal(new[] { "Plum", "Pear" }, Tiles());
+            mCtl.RemoveItem("plum");
+            Click(0);
+            mCtl.RemoveItem("pear");
+            Assert.Empty(Tiles());
+            Assert.Empty(mCtl.SelectedIDs);
 
             mCtl.ResetControl();
             Assert.Equal(0, mCtl.Count());
@@ -237,6 +242,30 @@ namespace ImageListControl.Tests
             Press(kKey);
             Assert.Equal(new[] { iTo }, mCtl.SelectedIndices);
             Assert.Equal(iTo == iFrom ? 0 : 1, mEvents.Count);
+        }
+
+        [Theory]
+        [InlineData(3, 0, Keys.Left)]
+        [InlineData(0, 9, Keys.Right)]
+        [InlineData(5, 2, Keys.Up)]
+        public void ArrowKeys_AfterAShiftRangeToTheEdge_KeepTheRange(int iAnchor, int iEnd, Keys kKey)
+        {
+            AddTiles(10);
+            Click(iAnchor);
+            Click(iEnd, Keys.Shift);
+            int[] aRange = mCtl.SelectedIndices;
+            Press(kKey);
+            Assert.Equal(aRange, mCtl.SelectedIndices);
+        }
+
+        [Fact]
+        public void Keys_LeaveTheFormsCaption()
+        {
+            mForm.Text = "Search";
+            AddTiles(3);
+            Click(0);
+            Press(Keys.Right);
+            Assert.Equal("Search", mForm.Text);
         }
 
         [Fact]
