@@ -27,7 +27,9 @@ Public Class NumberOval
         ' Draw a transparent background
         Dim boundsTransparent As New Rectangle(0, 0, Width - 1, Height - 1)
         Me.BackColor = Color.Transparent
-        g.FillRectangle(New SolidBrush(Color.Transparent), boundsTransparent)
+        Dim brushTransparent As New SolidBrush(Color.Transparent)
+        g.FillRectangle(brushTransparent, boundsTransparent)
+        brushTransparent.Dispose()
 
         ' Redraw the oval background
         Dim bounds As New Rectangle(0, 0, Width - 1, Height - 1)
@@ -41,6 +43,9 @@ Public Class NumberOval
         Dim textX As Single = (Width - textSize.Width) / 2
         Dim textY As Single = (Height - textSize.Height) / 2
         g.DrawString(_number.ToString(), font, textBrush, textX, textY)
+        brush.Dispose()
+        font.Dispose()
+        textBrush.Dispose()
     End Sub
 
 

@@ -57,7 +57,12 @@ Partial Public Class frmCheckout
             End If
 
             'Begin the UI
-            InitializeForm()
+            If bOK = True Then
+                InitializeForm()
+            Else
+                MsgBox(sError)
+                Me.Close()
+            End If
         Else
             MsgBox(sError)
             Me.Close()

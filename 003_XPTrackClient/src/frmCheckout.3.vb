@@ -233,11 +233,11 @@ Partial Public Class frmCheckout
         If My.Settings.FormState = -1 OrElse My.Settings.FormState = FormWindowState.Minimized Then
             Dim iWidth As Integer = Screen.PrimaryScreen.Bounds.Width
             Dim iHeight As Integer = Screen.PrimaryScreen.Bounds.Height
-            ' Centers the stored size on the primary screen. For 850x650 on a 1920x1080 screen
+            ' Centers the default size on the primary screen. For 850x650 on a 1920x1080 screen
             ' this gives (535, 215).
+            My.Settings.FormSize = New Size(850, 650)
             My.Settings.FormLocation = New Point((iWidth - My.Settings.FormSize.Width) / 2, (iHeight - My.Settings.FormSize.Height) / 2)
             My.Settings.FormState = FormWindowState.Normal
-            My.Settings.FormSize = New Size(850, 650)
             My.Settings.Save()
         End If
 

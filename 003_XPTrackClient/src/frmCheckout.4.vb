@@ -209,6 +209,7 @@ Partial Public Class frmCheckout
         Catch ex As Exception
             bRet = False
             sErr = ex.Message
+            ShowError(sErr, Nothing)
         Finally
             If conn IsNot Nothing Then
                 conn.Close()
@@ -645,6 +646,7 @@ Partial Public Class frmCheckout
 
             trans.Commit()
         Catch ex As Exception
+            bOK = False
             If trans IsNot Nothing Then
                 trans.Rollback()
             End If
@@ -665,7 +667,7 @@ Partial Public Class frmCheckout
             Dim sDescription As String = ""
             ' Re-runs the last lookup query to build the description shown after success.
             Dim dtItem As DataTable = db.GetDataTableBySQL(sSQL, Nothing, Nothing, "")
-            If dtItem IsNot Nothing AndAlso dt.Rows.Count > 0 Then
+            If dtItem IsNot Nothing AndAlso dtItem.Rows.Count > 0 Then
                 sDescription = modGeneral.NullToString(dtItem.Rows(0)("description"), "") & " (" & modGeneral.NullToString(dtItem.Rows(0)("stock_no"), "") & ")"
             End If
             AfterTransactionSuccess(sDescription, "")

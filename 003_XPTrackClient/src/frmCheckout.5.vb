@@ -22,8 +22,7 @@ Partial Public Class frmCheckout
         Dim sSQL = ""
         If actInfo.ItemType = ITEM_TYPE.UNIQUE Then
             ' For unique items the row is found by item_id alone, whatever its zone, so an
-            ' existing row is updated in place and zone_id is only written when a new row is
-            ' inserted.
+            ' existing row is updated in place and moved to the current zone.
             sSQL = "SELECT TOP 1 * FROM items_zones WHERE deleted_at IS NULL AND  item_id={0}"
         Else
             sSQL = "SELECT TOP 1 * FROM items_zones WHERE deleted_at IS NULL AND item_id={0} AND zone_id={1}"
@@ -78,11 +77,12 @@ Partial Public Class frmCheckout
             col_names.Add("on_hand") : col_values.Add(iOnHandCount)
             col_names.Add("total_count") : col_values.Add(iTotalCount)
 
+            col_names.Add("zone_id") : col_values.Add(m_iZoneId)
+
             Dim dbSucc As Integer = 0
             Dim RecordID As Integer = -1
             If iItemZoneID = -1 Then
                 col_names.Add("item_id") : col_values.Add(actInfo.ItemId)
-                col_names.Add("zone_id") : col_values.Add(m_iZoneId)
                 col_names.Add("created_locally") : col_values.Add(1) 'Created locally
                 bRes = db.InsertRecord(col_names, col_values, "items_zones", dbSucc, conn, trans, sErr, False, RecordID)
             Else
@@ -149,6 +149,12 @@ Partial Public Class frmCheckout
                 bRes = db.InsertRecord(col_names, col_values, "issued_items", dbSucc, conn, trans, sErr, False, RecordID)
             Else
                 'Need to update
+                ' A check-out issues the row to the selected person, whoever held a unique item
+                ' before.
+                If actinfo.ActivityType = ACTIVITY_TYPES.CHECK_OUT Then
+                    col_names.Add("entity_id") : col_values.Add(m_SelectedEntity.Key)
+                    col_names.Add("entity_type") : col_values.Add("user")
+                End If
                 dbSucc = db.UpdateRecord(col_names, col_values, "issued_items", "", String.Format(" WHERE id={0} ", iIssuedItemID), 0, conn, trans, sErr, False)
                 ' Here 0 counts as success, unlike UpdateItemZone, which needs a non-zero result.
                 If dbSucc > -1 Then
@@ -220,11 +226,11 @@ Partial Public Class frmCheckout
 
             ' Rows are merged by stock number. The first row's serial, descriptions and ids are
             ' kept, and later quantities are added to that same object, so stock A with 2 and 3
-            ' becomes one row of 5. This also merges unique items that share a stock number.
+            ' becomes one row of 5. Unique items keep a row each, with their own serial and id.
             For Each itm As CheckedOutItem In checkedOutItems
                 Dim foundItemInConsList = False
                 For Each consCOI As CheckedOutItem In consolidatedList
-                    If consCOI.sStockNo = itm.sStockNo Then
+                    If consCOI.sStockNo = itm.sStockNo AndAlso itm.iItemType <> ITEM_TYPE.UNIQUE Then
                         foundItemInConsList = True
                         consCOI.iQuantity += itm.iQuantity
                         Exit For

@@ -103,7 +103,7 @@ Partial Public Class frmCheckout
                 ' including each single digit, turns appending on so the next digit extends the
                 ' quantity.
                 Select Case UCase(strInput)
-                    Case "XPTCQUE", "XPTPROC", "XPTCQTY", "XPTMOUT", "XPTMOIN", "XPTMRIN"
+                    Case "XPTCQUE", "XPTPROC", "XPTCQTY", "XPTMOUT", "XPTMOIN", "XPTMUNQ"
                         m_boolXPTQTYAppendNext = False
                     Case "XPTQTY0"
                         If txtQuantity.Text = "1" Then
@@ -247,7 +247,11 @@ Partial Public Class frmCheckout
         picReadyToSetZone.Visible = False
         pnlReadyToScanItems.Visible = False
 
-        ' The id columns are hidden from the grid.
+        ' The id columns are hidden from the grid. A failed query shows its error instead.
+        If oDT Is Nothing Then
+            ShowError(sErr)
+            Return
+        End If
         FillTextSearch(dgvList, oDT, True, True, "id,ID")
     End Sub
     ''' <summary>

@@ -329,7 +329,7 @@ Partial Public Class frmCheckout
         ' Save to memory using the Jpeg format
         bmp.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
         ' read to end
-        Dim bmpBytes As Byte() = ms.GetBuffer()
+        Dim bmpBytes As Byte() = ms.ToArray()
         ' The bitmap passed in is disposed here, so the caller must not use it afterwards.
         bmp.Dispose()
         ms.Close()

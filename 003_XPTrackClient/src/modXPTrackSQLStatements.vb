@@ -37,9 +37,9 @@ Module modXPTrackSQLStatements
                 lstColumns.Add("ci.description")
                 lstColumns.Add("mfg.name")
                 lstColumns.Add("serial_number")
-            End If
 
-            sWhere = " AND " & CreateSqlWhereLike(lstColumns, sFilter, False)
+                sWhere = " AND " & CreateSqlWhereLike(lstColumns, sFilter, False)
+            End If
         End If
         If Not String.IsNullOrEmpty(sAdditionalWhere) Then sWhere = sWhere & sAdditionalWhere
 

@@ -155,6 +155,15 @@ Public Class CheckoutFlowTests
         CloseForm(f)
     End Sub
 
+    <Fact> Public Sub X6_CheckOut_AUniqueItemLastIssuedToAnother_IsIssuedToTheEmployee()
+        Dim f = StartWith("Main Room", "1001")
+        InsertRow(ConnString, "issued_items", "item_id", ITEM_DRILL, "entity_id", USER_JANE, "entity_type", "user", "quantity", 0)
+        Scan(f, "D-100")
+        Scan(f, "go")
+        Assert.Equal("1:1", QueryValue("SELECT group_concat(entity_id || ':' || quantity) FROM issued_items WHERE item_id = 1"))
+        CloseForm(f)
+    End Sub
+
     ''' <summary>Jane has 2 gloves and the saw (kept in the Annex) checked out; the counter is in Main Room, in Check In mode.</summary>
     Private Shared Function StartCheckIn() As frmCheckout
         Dim f = StartForm()
@@ -175,7 +184,7 @@ Public Class CheckoutFlowTests
         Assert.Equal("This will check in all this user's items - are you sure?", lTexts(0))
         Assert.StartsWith("Item Stock Numbers-S-400, ", lTexts(1))
         Assert.Contains("do not belong to the selected zone", lTexts(1))
-        Assert.Equal("1:1:1/1,2:1:12/12,3:1:10/10,4:2:1/1", ZoneCounts())
+        Assert.Equal("1:1:1/1,2:1:12/12,3:1:10/10,4:1:1/1", ZoneCounts())
         Assert.Equal("0", Issued(ITEM_GLOVES))
         Assert.Equal("0", Issued(ITEM_SAW))
         Assert.Contains("item_ids=2,4" & vbLf & "quantities=2,1", CStr(QueryValue("SELECT body FROM sync_queue WHERE request_type = 'check_in'")))

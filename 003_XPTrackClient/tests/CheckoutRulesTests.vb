@@ -90,24 +90,25 @@ Public Class CheckoutRulesTests
 
     <Fact> Public Sub LoadCheckedOutItemsIntoDGV_MergesRowsByStockNumber()
         Dim f = StartWith("Main Room")
-        Dim a = {ITEM_GLOVES, 2, ITEM_TAPE, 1, ITEM_GLOVES, 3, ITEM_DRILL, 1, ITEM_SAW, 0}
+        InsertRow(ConnString, "items", "id", 5, "stock_no", "D-100", "serial_number", "SN-556", "description", "Drill", "item_type", 0)
+        Dim a = {ITEM_GLOVES, 2, ITEM_TAPE, 1, ITEM_GLOVES, 3, ITEM_DRILL, 1, ITEM_SAW, 0, 5, 1}
         For i As Integer = 0 To a.Length - 1 Step 2
             InsertRow(ConnString, "issued_items", "item_id", a(i), "entity_id", USER_JOHN, "entity_type", "user", "quantity", a(i + 1))
         Next
         Assert.True(CBool(CallPrivate(f, "LoadCheckedOutItemsIntoDGV", USER_JOHN, "")))
-        Assert.Equal({"1 D-100 Unique", "1 T-300 Consumable", "5 G-200 Commodity"}, GridRows(f).OrderBy(Function(s) s).ToArray())
+        Assert.Equal({"1 D-100 Unique", "1 D-100 Unique", "1 T-300 Consumable", "5 G-200 Commodity"}, GridRows(f).OrderBy(Function(s) s).ToArray())
         Assert.True(CBool(GetPrivate(f, "m_bUserCheckedOutItemsDisplayed")))
         CloseForm(f)
     End Sub
 
     ''' <summary>
-    ''' UpdateItemZone and UpdateIssuedItems for John in a zone: unique items are found by item whatever the zone,
-    ''' commodity moves on hand and total, consumable on hand only; a missing row is inserted; unique check-in leaves the counts.
+    ''' UpdateItemZone and UpdateIssuedItems for John in a zone: unique items are found by item whatever the zone and
+    ''' move to it, commodity moves on hand and total, consumable on hand only; a missing row is inserted; unique check-in leaves the counts.
     ''' </summary>
     <Theory>
     <InlineData(ITEM_DRILL, Mode.CHECK_OUT, 1, 1, 0, "1:0/1", "1")>
     <InlineData(ITEM_DRILL, Mode.CHECK_IN, 1, 1, 1, "1:1/1", "0")>
-    <InlineData(ITEM_SAW, Mode.CHECK_OUT, 1, 1, 0, "2:0/1", "1")>
+    <InlineData(ITEM_SAW, Mode.CHECK_OUT, 1, 1, 0, "1:0/1", "1")>
     <InlineData(ITEM_GLOVES, Mode.CHECK_OUT, 3, 1, 0, "1:7/7", "3")>
     <InlineData(ITEM_GLOVES, Mode.CHECK_IN, 3, 3, 5, "1:10/10,3:3/3", "2")>
     <InlineData(ITEM_TAPE, Mode.CHECK_OUT, 3, 1, 0, "1:7/10", "3")>

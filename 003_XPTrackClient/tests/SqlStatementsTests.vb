@@ -90,6 +90,11 @@ Public Class SqlStatementsTests
     End Sub
 
     <Fact>
+    Public Sub FindItems_BlankFilter_ListsEveryItem()
+        Assert.Equal({"ST-100", "ST-200"}, Column(Query(SQL_FIND_ITEMS("   ", -1, -1, True, "", False)), "Stock #").OrderBy(Function(x) x))
+    End Sub
+
+    <Fact>
     Public Sub FindItems_IssuedToNameAndPicture()
         Dim dt As DataTable = Query(SQL_FIND_ITEMS("", -1, -1, True, "", True))
         Dim drill As DataRow = dt.Select("ItemID = 10")(0), gloves As DataRow = dt.Select("ItemID = 11")(0)
