@@ -126,7 +126,7 @@ Public Class SqlStatementsTests
         Assert.Equal(bInZone, m_db.ExecuteScalarQuery(sSQL, "", Nothing, Nothing, sErr) > 0)
     End Sub
 
-    ' UpdateItemZone and UpdateIssuedItems (frmCheckout.5.vb): SELECT TOP 1 on the transaction finds the row
+    ' UpdateItemZone and UpdateIssuedItems (frmCheckout.CountsAndGrid.vb): SELECT TOP 1 on the transaction finds the row
     ' that InsertRecord or UpdateRecord then writes.
     <Fact>
     Public Sub CountRows_FoundAndWrittenInTransaction()
