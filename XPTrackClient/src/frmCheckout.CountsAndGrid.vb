@@ -14,10 +14,7 @@ Imports System.Data.Common
 Partial Public Class frmCheckout
     Inherits System.Windows.Forms.Form
 
-    'Enums
-
-    'Unified Item Info
-    Private Function UpdateItemZone(ByVal db As cDb, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByVal actInfo As ActivityInfo, ByRef sErr As String)
+    Private Function UpdateItemZone(ByVal db As cDb, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByVal actInfo As ActivityInfo, ByRef sErr As String) As Boolean
         Dim bRes As Boolean = False
         Dim sSQL = ""
         If actInfo.ItemType = ITEM_TYPE.UNIQUE Then
@@ -96,7 +93,7 @@ Partial Public Class frmCheckout
     End Function
 
 
-    Private Function UpdateIssuedItems(ByVal db As cDb, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByVal actinfo As ActivityInfo, ByRef sErr As String)
+    Private Function UpdateIssuedItems(ByVal db As cDb, ByVal conn As DbConnection, ByVal trans As DbTransaction, ByVal actinfo As ActivityInfo, ByRef sErr As String) As Boolean
         Dim bRes As Boolean = False
 
         Dim sSQL = ""
@@ -218,8 +215,7 @@ Partial Public Class frmCheckout
             ' Consolidate the list?
             Dim checkedOutItems = New List(Of CheckedOutItem)
             For Each dr As DataRow In dt.Rows
-                Dim checkedOutItemTemp = New CheckedOutItem(dr)
-                checkedOutItems.Add(checkedOutItemTemp)
+                checkedOutItems.Add(New CheckedOutItem(dr))
             Next
 
             Dim consolidatedList = New List(Of CheckedOutItem)
@@ -351,7 +347,7 @@ Partial Public Class frmCheckout
         Next
     End Sub
 
-    Private Function SetItemTypeName(itemTypeName As String) As ITEM_TYPE
+    Private Function GetItemTypeFromName(itemTypeName As String) As ITEM_TYPE
         ' Matching ignores case and surrounding spaces. A null argument throws on ToLower.
         Dim val = itemTypeName.ToLower().Trim()
         Select Case val
@@ -375,7 +371,7 @@ Partial Public Class frmCheckout
                 val = "Consumable"
             Case ITEM_TYPE.COMMODITY
                 val = "Commodity"
-            ' Unknown codes display as "Unique", the same text SetItemTypeName reads back as
+            ' Unknown codes display as "Unique", the same text GetItemTypeFromName reads back as
             ' UNIQUE.
             Case Else
                 val = "Unique"

@@ -260,14 +260,14 @@ Partial Public Class frmCheckout
     ''' <param name="sFilter">Filter string from search bar</param>
     ''' <param name="sErr">Error message if any</param>
     ''' <returns>DataTable containing the best Users found from the search results</returns>
-    Private Function FindBestUsers(ByVal sFilter As String, ByRef sErr As String)
+    Private Function FindBestUsers(ByVal sFilter As String, ByRef sErr As String) As DataTable
         Dim sSQL As String = SQL_FIND_USERS(sFilter, -1, -1, "")
         Dim OriginalResults As DataTable = m_db.GetDataTableBySQL(sSQL, Nothing, Nothing, sErr)
         ' These are the user columns the filter text is matched against when picking the best
         ' results.
-        Dim aResults As New List(Of String) From {"first_name", "last_name", "badge_no_top"}
+        Dim lFields As New List(Of String) From {"first_name", "last_name", "badge_no_top"}
 
-        Return GetBestResults(OriginalResults, sFilter, aResults, "display_name", 8, sErr)
+        Return GetBestResults(OriginalResults, sFilter, lFields, "display_name", 8, sErr)
     End Function
     ''' <summary>
     ''' Find best items based on user input
@@ -275,14 +275,14 @@ Partial Public Class frmCheckout
     ''' <param name="sFilter">Filter string from search bar</param>
     ''' <param name="sErr">Error message if any</param>
     ''' <returns>DataTable containing the best Items found from the search results</returns>
-    Private Function FindBestItems(ByVal sFilter As String, ByVal sWhere As String, ByRef sErr As String)
+    Private Function FindBestItems(ByVal sFilter As String, ByVal sWhere As String, ByRef sErr As String) As DataTable
         Dim sSQL As String = SQL_FIND_ITEMS(sFilter, -1, -1, True, sWhere, False)
         Dim OriginalResults As DataTable = m_db.GetDataTableBySQL(sSQL, Nothing, Nothing, sErr)
         ' These are the item columns the filter text is matched against when picking the best
         ' results.
-        Dim aResults As New List(Of String) From {"stock_no", "serial_number", "item_description", "catalog_description"}
+        Dim lFields As New List(Of String) From {"stock_no", "serial_number", "item_description", "catalog_description"}
 
-        Return GetBestResults(OriginalResults, sFilter, aResults, "display_name", 8, sErr)
+        Return GetBestResults(OriginalResults, sFilter, lFields, "display_name", 8, sErr)
     End Function
 
     ''' <summary>

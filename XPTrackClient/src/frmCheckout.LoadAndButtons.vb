@@ -17,8 +17,6 @@ Partial Public Class frmCheckout
         End If
 
         'get our local application version. Do this first thing so we don't have to keep calling this static function later
-        Dim oAsm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim oAsmName As System.Reflection.AssemblyName = oAsm.GetName
         ' The version has three parts with no revision, for example 2.4.117. The sync client
         ' receives this string.
         g_sApplicationVersion = My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Build
@@ -126,7 +124,7 @@ Partial Public Class frmCheckout
         ' reaches COLOR_STEP and the timer stops.
         Static nStep As Integer = 0
 
-        If nStep = Me.COLOR_STEP Then
+        If nStep = COLOR_STEP Then
             nStep = 0
             tmrFadeHeaderTitle.Enabled = False
             cpnlInput.BackColor = m_BackColorOrig
@@ -134,15 +132,15 @@ Partial Public Class frmCheckout
             Dim targetColor As Integer = 254
 
             'Increase Red
-            Dim diffR As Integer = CInt((targetColor - m_BackColorOrig.R) / 15.0)
+            Dim diffR As Integer = CInt((targetColor - m_BackColorOrig.R) / COLOR_STEP)
             Dim newRed As Integer = targetColor - (diffR * nStep)
 
             'Increase Green
-            Dim diffG As Integer = CInt((targetColor - m_BackColorOrig.G) / 15.0)
+            Dim diffG As Integer = CInt((targetColor - m_BackColorOrig.G) / COLOR_STEP)
             Dim newGreen As Integer = targetColor - (diffG * nStep)
 
             'Increase Blue
-            Dim diffB As Integer = CInt((targetColor - m_BackColorOrig.B) / 15.0)
+            Dim diffB As Integer = CInt((targetColor - m_BackColorOrig.B) / COLOR_STEP)
             Dim newBlue As Integer = targetColor - (diffB * nStep)
 
             cpnlInput.BackColor = System.Drawing.Color.FromArgb(m_BackColorOrig.A, newRed, newGreen, newBlue)
@@ -253,7 +251,6 @@ Partial Public Class frmCheckout
         ' Quantity is loaded only for a single selected row. With several rows selected, the
         ' previous quantity stays.
         If dgvItems.SelectedRows.Count = 1 Then
-            m_CurrentRow = -1
             m_CurrentRow = dgvItems.SelectedRows(0).Index
             ' CInt throws if the colQty cell does not hold a numeric value.
             m_CurrentQty = CInt(dgvItems.Rows(m_CurrentRow).Cells("colQty").Value)

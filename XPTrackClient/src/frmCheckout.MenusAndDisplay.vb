@@ -325,9 +325,7 @@ Partial Public Class frmCheckout
 
     End Sub
     Private Sub SetDisplayForOperationMode()
-        Dim newFont As New Font("Microsoft Sans Serif", 24)
-
-        lblMode.Font = newFont
+        lblMode.Font = New Font("Microsoft Sans Serif", 24)
         txtInput.Text = ""
         If Me.Visible Then
             txtInput.Focus()
@@ -491,7 +489,7 @@ Partial Public Class frmCheckout
         SetToolStripItemCount()
 
     End Sub
-    Public Function GetModeString(mode As ACTIVITY_TYPES)
+    Public Function GetModeString(mode As ACTIVITY_TYPES) As String
         ' An unknown mode returns error text instead of throwing, so the status line still
         ' renders.
         Select Case mode
@@ -572,9 +570,6 @@ Partial Public Class frmCheckout
         txtStatusWithPic.Visible = True
         picEmpOrItemImage.Visible = True
 
-        If drItem("ItemID") = -1 Then
-        End If
-
         'Name: AL-01 SCSI Attachement
         Dim sDescription As String = NullToString(drItem("description"), "")
         Dim sCatalogDesc As String = NullToString(drItem("catalog_description"), "")
@@ -609,8 +604,6 @@ Partial Public Class frmCheckout
         rect.Size = New Size(100, 92)
 
         setImageIntoPicRect(imgPic, picEmpOrItemImage, rect)
-
-        rect = Nothing
 
         Dim iWidth As Integer = picEmpOrItemImage.Width
         ' Right-aligns the picture with an 8-pixel margin. With a parent 400 wide and a picture

@@ -6,10 +6,6 @@ Imports Ralvaria.DatabaseSyncClient
 Partial Public Class frmCheckout
     Inherits System.Windows.Forms.Form
 
-#Region "Constants"
-
-#End Region
-
     Private Function ProcessTransaction(Optional ByVal bOnlySelected As Boolean = False) As Boolean
         Dim sUserName As String = ""
 
@@ -69,16 +65,16 @@ Partial Public Class frmCheckout
             For Each row As DataGridViewRow In dgvItems.Rows
                 info.Quantity = modGeneral.NullToInteger(row.Cells(0).Value, 0)
                 info.ItemId = modGeneral.NullToInteger(row.Cells(9).Value, -1)
-                info.ItemType = SetItemTypeName(CStr(row.Cells(5).Value))
+                info.ItemType = GetItemTypeFromName(CStr(row.Cells(5).Value))
                 info.StockNo = modGeneral.NullToString(row.Cells(1).Value, "")
                 info.SerialNo = modGeneral.NullToString(row.Cells(2).Value, "")
                 info.EntityType = "user"
                 info.ActivityType = m_modeCurrent
 
-                ' For a check-in of item type 1, the scanned quantity is compared with what the
+                ' For a check-in of a commodity, the scanned quantity is compared with what the
                 ' employee has issued. The operator can confirm a larger or unissued quantity or
                 ' skip the row.
-                If info.ActivityType = ACTIVITY_TYPES.CHECK_IN And info.ItemType = 1 Then
+                If info.ActivityType = ACTIVITY_TYPES.CHECK_IN And info.ItemType = ITEM_TYPE.COMMODITY Then
                     Dim sSQL As String = modXPTrackSQLStatements.SQL_ISSUED_ITEMS(info.EntityId, info.EntityType, info.ItemId, "")
                     Dim dt As DataTable = m_db.GetDataTableBySQL(sSQL, conn, trans, sErr)
                     Dim iIssuedQty As Integer = 0
@@ -104,10 +100,10 @@ Partial Public Class frmCheckout
                 ' The first failed update stops the loop. The exception below then rolls back
                 ' every row already written.
                 If bOK Then
-                    bOK = CBool(UpdateItemZone(m_db, conn, trans, info, sErr))
+                    bOK = UpdateItemZone(m_db, conn, trans, info, sErr)
                 End If
                 If bOK Then
-                    bOK = CBool(UpdateIssuedItems(m_db, conn, trans, info, sErr))
+                    bOK = UpdateIssuedItems(m_db, conn, trans, info, sErr)
                 End If
                 If Not bOK Then
                     Exit For
@@ -161,7 +157,7 @@ Partial Public Class frmCheckout
         Return bOK
     End Function
 
-    Private Function ValidateItemsCanCheckIN(ByVal bonlySelected As Boolean) As Object
+    Private Function ValidateItemsCanCheckIN(ByVal bonlySelected As Boolean) As Boolean
         Dim bRet As Boolean = True
         Dim sErr As String = ""
         Dim sMsg As String = ""
@@ -453,7 +449,7 @@ Partial Public Class frmCheckout
                 sExtra = ""
                 If m_modeCurrent = ACTIVITY_TYPES.CHECK_IN_UNIQUE_ITEMS Then
                     ' Unique check-in mode limits the search to item_type 0.
-                    sExtra &= String.Format(" AND i.item_type={0}", 0)
+                    sExtra &= String.Format(" AND i.item_type={0}", CInt(ITEM_TYPE.UNIQUE))
                 End If
                 sSQL = modXPTrackSQLStatements.SQL_FIND_ITEMS("", -1, 2, True, "AND ((UPPER(i.stock_no)='" & sEntry.ToUpper().Replace("'", "''") & "') or (UPPER(i.serial_number)='" & sEntry.ToUpper().Replace("'", "''") & "')) " & sExtra, True)
                 dt = m_db.GetDataTableBySQL(sSQL, conn, Nothing, sErr)
@@ -563,7 +559,7 @@ Partial Public Class frmCheckout
         ' Lookup order is id, then stock_no, then serial_number, all limited to item_type 0. Each
         ' later step runs only while no item has been found.
         If iID <> -1 Then
-            sWhere = "AND (item_type=" & 0 & ") "
+            sWhere = "AND (item_type=" & ITEM_TYPE.UNIQUE & ") "
             sSQL = modXPTrackSQLStatements.SQL_FIND_ITEMS("", iID, 1, True, sWhere, False)
             dt = db.GetDataTableBySQL(sSQL, Nothing, Nothing, sErr)
             If dt Is Nothing Then
@@ -576,7 +572,7 @@ Partial Public Class frmCheckout
         End If
 
         If iID = -1 Then
-            sWhere = "AND (item_type=" & 0 & ") AND  (stock_no='" & sItemEntry.Replace("'", "''") & "')"
+            sWhere = "AND (item_type=" & ITEM_TYPE.UNIQUE & ") AND  (stock_no='" & sItemEntry.Replace("'", "''") & "')"
             sSQL = modXPTrackSQLStatements.SQL_FIND_ITEMS("", -1, 2, True, sWhere, False)
             dt = db.GetDataTableBySQL(sSQL, Nothing, Nothing, sErr)
             If dt Is Nothing Then
@@ -588,7 +584,7 @@ Partial Public Class frmCheckout
         End If
 
         If iID = -1 Then
-            sWhere = "AND (item_type=" & 0 & ") AND  (serial_number='" & sItemEntry.Replace("'", "''") & "')"
+            sWhere = "AND (item_type=" & ITEM_TYPE.UNIQUE & ") AND  (serial_number='" & sItemEntry.Replace("'", "''") & "')"
             sSQL = modXPTrackSQLStatements.SQL_FIND_ITEMS("", -1, 2, True, sWhere, False)
             dt = db.GetDataTableBySQL(sSQL, Nothing, Nothing, sErr)
             If dt Is Nothing Then
@@ -622,15 +618,15 @@ Partial Public Class frmCheckout
             Dim info As New ActivityInfo()
             info.Quantity = 1
             info.ItemId = iID
-            info.ItemType = 0
+            info.ItemType = ITEM_TYPE.UNIQUE
             info.ActivityType = ACTIVITY_TYPES.CHECK_IN_UNIQUE_ITEMS
             info.TransactionDate = cDb.UtcNowForDBInsert()
             ' EntityId -1 means no employee is attached to this check-in.
             info.EntityId = -1
 
-            bOK = CBool(UpdateItemZone(db, conn, trans, info, sErr))
+            bOK = UpdateItemZone(db, conn, trans, info, sErr)
             If bOK Then
-                bOK = CBool(UpdateIssuedItems(db, conn, trans, info, sErr))
+                bOK = UpdateIssuedItems(db, conn, trans, info, sErr)
             End If
 
             Dim lstItemIds As New List(Of Integer)

@@ -187,7 +187,7 @@ Partial Public Class frmCheckout
 
     End Class
 
-    Private Function GetBestResults(dt As DataTable, sFilter As String, lFields As List(Of String), sDisplayField As String, iLimit As Integer, ByRef sErr As String)
+    Private Function GetBestResults(dt As DataTable, sFilter As String, lFields As List(Of String), sDisplayField As String, iLimit As Integer, ByRef sErr As String) As DataTable
         Dim lFlagCrossReference As New List(Of KeyValuePair(Of Integer, KeyValuePair(Of Integer, Integer)))
 
         'Keydimension is row index, value dimension is the Lev result (optimal result) for that row
@@ -281,8 +281,8 @@ Partial Public Class frmCheckout
             Exit Sub
         End If
 
-        ' Only unique-item check-in narrows the search, to rows with item_type 0.
-        If m_modeCurrent = ACTIVITY_TYPES.CHECK_IN_UNIQUE_ITEMS Then sAddendum = " AND item_type=" & 0
+        ' Only unique-item check-in narrows the search, to unique items.
+        If m_modeCurrent = ACTIVITY_TYPES.CHECK_IN_UNIQUE_ITEMS Then sAddendum = " AND item_type=" & ITEM_TYPE.UNIQUE
 
         Dim dtItems As DataTable = FindBestItems(sFilter, sAddendum, sErr)
         If mnuUseImages.Checked Then
@@ -308,8 +308,8 @@ Partial Public Class frmCheckout
                 Else
                     ' Columns named here are hidden, not removed. "id" must stay in the grid
                     ' because the selection handlers read it by name.
-                    Dim sHideCollums As String = "ID,badge_no,search_string,user_id,company_id,display_name,picture,picture_id,ItemType,ItemId,item_id,id,external_id,parent_id,catalog_item_id,ItemType,stock_no,alternate_stock_no,serial_number,issued_to_user_id,issued_to_company_id,shortcut_no,location,location_id,gps_latitude,gps_longitude,gps_altitude,job,job_id,purchase_date,installed_on,warranty_exp,depreciation_years,requested_reorder_at,reordered_qty,vendor_id,vendor_part_no,next_inspection_date,rented,hourly_rate,daily_rate,weekly_rate,monthly_rate,billable,record_weight,last_purchase_price,last_counted_at,notes,created_at,updated_at,deleted_at,status,status_note,item_type,verification_required,total_count,on_hand,consignment_count,low_level,target_level,high_level,id1,external_id1,description1,mfg_part_url,vendor_part_url,recommended_stock_no,unit_of_measure,manufacturer_id,manufacturer_model,manufacturer_name,category,msrp,upc,catalog_item_picture_id,inspection_interval,default_item_type,created_at1,updated_at1,deleted_at1,picture_id,search_string,picture,mfg_name,display_name,updated_at2"
-                    FillTextSearch(dgvList, dtItems, , , sHideCollums)
+                    Dim sHideColumns As String = "ID,badge_no,search_string,user_id,company_id,display_name,picture,picture_id,ItemType,ItemId,item_id,id,external_id,parent_id,catalog_item_id,ItemType,stock_no,alternate_stock_no,serial_number,issued_to_user_id,issued_to_company_id,shortcut_no,location,location_id,gps_latitude,gps_longitude,gps_altitude,job,job_id,purchase_date,installed_on,warranty_exp,depreciation_years,requested_reorder_at,reordered_qty,vendor_id,vendor_part_no,next_inspection_date,rented,hourly_rate,daily_rate,weekly_rate,monthly_rate,billable,record_weight,last_purchase_price,last_counted_at,notes,created_at,updated_at,deleted_at,status,status_note,item_type,verification_required,total_count,on_hand,consignment_count,low_level,target_level,high_level,id1,external_id1,description1,mfg_part_url,vendor_part_url,recommended_stock_no,unit_of_measure,manufacturer_id,manufacturer_model,manufacturer_name,category,msrp,upc,catalog_item_picture_id,inspection_interval,default_item_type,created_at1,updated_at1,deleted_at1,picture_id,search_string,picture,mfg_name,display_name,updated_at2"
+                    FillTextSearch(dgvList, dtItems, , , sHideColumns)
                 End If
             Else
                 imgSearch.Visible = False
@@ -450,7 +450,7 @@ Partial Public Class frmCheckout
     End Sub
     Private Sub dgvList_KeyUp(sender As Object, e As KeyEventArgs) Handles dgvList.KeyUp
         Select Case e.KeyValue
-            Case 13 'enter
+            Case Keys.Enter
                 ' -1 means nothing was picked, so an item whose id is -1 could never be chosen by
                 ' keyboard.
                 Dim iCurrentID As Integer = -1
@@ -476,21 +476,21 @@ Partial Public Class frmCheckout
                     Beep()
                 End If
 
-            Case 27 'esc
+            Case Keys.Escape
                 txtInput.Focus()
                 e.Handled = True
         End Select
     End Sub
     Private Sub imgSearch_KeyUp(sender As Object, e As KeyEventArgs) Handles imgSearch.KeyUp
         Select Case e.KeyValue
-            Case 13 'enter
+            Case Keys.Enter
                 ' Enter takes the first selected image even when several are selected, while
                 ' double-click insists on exactly one.
                 If imgSearch.SelectedIDs.Length > 0 Then
                     ProcessEntry(imgSearch.SelectedIDs(0))
                     e.Handled = True
                 End If
-            Case 27 'esc
+            Case Keys.Escape
                 txtInput.Focus()
                 e.Handled = True
         End Select
@@ -614,18 +614,18 @@ Partial Public Class frmCheckout
         If m = 0 Then Return n
 
         ' Step 2
-        For i As Integer = 0 To n - 1 + 1
+        For i As Integer = 0 To n
             d(i, 0) = i
         Next
-        For j As Integer = 0 To m - 1 + 1
+        For j As Integer = 0 To m
             d(0, j) = j
         Next
 
         ' Step 3
-        For i As Integer = 1 To n - 1 + 1
+        For i As Integer = 1 To n
 
             ' Step 4
-            For j As Integer = 1 To m - 1 + 1
+            For j As Integer = 1 To m
 
                 ' Step 5
                 Dim cost As Integer = If((t.Chars(j - 1) = s.Chars(i - 1)), 0, 1)

@@ -71,9 +71,9 @@ Public Class CheckoutRulesTests
     <InlineData(" Commodity Item ", ItemType.COMMODITY)>
     <InlineData("CONSUMABLE", ItemType.CONSUMABLE)>
     <InlineData("Tool", ItemType.UNIQUE)>
-    Public Sub SetItemTypeName_ReadsTheGridsTypeName(sName As String, iType As ItemType)
+    Public Sub GetItemTypeFromName_ReadsTheGridsTypeName(sName As String, iType As ItemType)
         Using f As New frmCheckout()
-            Assert.Equal(iType, CallPrivate(f, "SetItemTypeName", sName))
+            Assert.Equal(iType, CallPrivate(f, "GetItemTypeFromName", sName))
         End Using
     End Sub
 
