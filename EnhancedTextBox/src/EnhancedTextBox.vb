@@ -476,13 +476,10 @@ Public Property RegularExpressionErrorMessage() As String
     End Sub
 
     Public Sub setHighlightGradientVisible(ByVal bVisible As Boolean)
-        Dim b_getAwayFromHighlights As Boolean = True
-        If b_getAwayFromHighlights = True Then
-            ' All rings are hidden before being laid out again with the requested visibility.
-            m_lblHighLight3.Visible = False
-            m_lblHighLight2.Visible = False
-            m_lblHighLight1.Visible = False
-        End If
+        ' All rings are hidden before being laid out again with the requested visibility.
+        m_lblHighLight3.Visible = False
+        m_lblHighLight2.Visible = False
+        m_lblHighLight1.Visible = False
 
         updateHighlightGradient(bVisible)
     End Sub

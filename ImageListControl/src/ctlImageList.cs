@@ -181,20 +181,20 @@ namespace ImageListControl
         /// </summary>
         public bool ContainsEntry(string sSearch)
         {
-            bool bTrue = false;
+            bool bFound = false;
 
             if (mImageData != null)
             {
                 for (int i = 0; i < mImageData.Count; i++)
                 {
-                    ImageEntry ie = (ImageEntry)mImageData[i];
+                    ImageEntry ie = mImageData[i];
                     if (ie.SearchString.ToLower() == sSearch.ToLower())
                     {
-                        bTrue = true;
+                        bFound = true;
                         break;
                     }
                 }
-                return bTrue;
+                return bFound;
             }
             return false;
         }
@@ -449,8 +449,7 @@ namespace ImageListControl
                 // before the list is cleared.
                 foreach (Image image in mFilteredImages)
                 {
-                    Image imgToDispose = image;
-                    imgToDispose.Dispose();
+                    image.Dispose();
                 }
                 mFilteredImages.Clear();
                 Items.Clear();
